@@ -1,0 +1,33 @@
+''' <summary>
+''' Runs RptYA0231_Out over gdtbMain when it opens, after the fetch, and by gintPrintType shows it
+''' in the viewer (1), prints it to gstrPrinterNm or the settings' printer (2) or writes the PDF
+''' chosen in the file dialog (3). Printing and the PDF close the form by themselves.
+''' </summary>
+Public Class mFrmRptPrint
+    Inherits Form
+
+    Private ReadOnly mViewer As New DataDynamics.ActiveReports.Viewer.Viewer With {.Dock = DockStyle.Fill}
+
+    Public Sub New()
+        Text = "印刷プレビュー"
+        ClientSize = New Size(1160, 760)
+        StartPosition = FormStartPosition.CenterScreen
+        Controls.Add(mViewer)
+    End Sub
+
+    Private Sub mFrmRptPrint_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        Dim rpt As New RptYA0231_Out
+        rpt.Run()
+        Select Case gintPrintType
+            Case 1
+                Text = gHeaderTitle.TrimEnd & " " & Text
+                mViewer.Document = rpt.Document
+            Case 2
+                rpt.Document.Print(If(gstrPrinterNm.Trim = "", gstrIniプリンター, gstrPrinterNm.Trim))
+                BeginInvoke(New MethodInvoker(AddressOf Close))
+            Case 3
+                rpt.Document.ExportPdf(gobjCommDB.mstrCSV_Write_File_Name)
+                BeginInvoke(New MethodInvoker(AddressOf Close))
+        End Select
+    End Sub
+End Class

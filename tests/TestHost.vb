@@ -1,0 +1,72 @@
+''' <summary>
+''' Runs the program from its Sub Main on an STA thread over fresh shared objects and settings, and
+''' hands the test the range screen once it is shown.
+''' </summary>
+Friend Module TestHost
+    Friend ReadOnly gstrDir As String = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c, "\"c)
+    Friend ReadOnly gstrSetting As String = gstrDir & "/INI/Setting.xml"
+    Friend ReadOnly gstr画面定義 As String = gstrDir & "/INI/YA0231_発注残管理表.xml"
+
+    ''' <summary>Writes the settings file: the sample database, store 99999, operator 42.</summary>
+    Friend Sub subSettings(Optional ByVal actEdit As Action(Of Xml初期設定Data) = Nothing)
+        Dim c As New clsCommDB With {.mstrPATH = gstrDir}
+        With c.Xml初期設定
+            .Xml名称 = "テスト商事" : .Xml担当者 = "42"
+            .Xmlオラクル = "Host=127.0.0.1;Port=" & If(Environment.GetEnvironmentVariable("PGPORT"), "55432") & ";Username=postgres;Database=ya0231"
+            .XmlCSV_WRITE_PATH = IO.Path.GetTempPath() : .XmlPDF_PATH = IO.Path.GetTempPath()
+        End With
+        actEdit?.Invoke(c.Xml初期設定)
+        c.psb共通終了()
+    End Sub
+
+    Friend Function fncSettings() As Xml初期設定Data
+        Dim c As New clsCommDB With {.mstrPATH = gstrDir}
+        Assert.True(c.pfc共通開始(Nothing))
+        Return c.Xml初期設定
+    End Function
+
+    ''' <summary>Starts the program; actShown runs on the UI thread once the range screen shows.</summary>
+    Private mexErr As Exception
+
+    Friend Sub subRun(ByVal actShown As Action(Of Frmプリント範囲))
+        mexErr = Nothing
+        Dim th As New Threading.Thread(Sub()
+                                           Try
+                                               AddHandler Application.ThreadException, Sub(o, e)
+                                                                                           mexErr = If(mexErr, e.Exception)
+                                                                                           Application.ExitThread()
+                                                                                       End Sub
+                                               subObjects()
+                                               subShown(actShown)
+                                               modYA0231.Main()
+                                           Catch ex As Exception
+                                               mexErr = If(mexErr, ex)
+                                           End Try
+                                       End Sub)
+        th.SetApartmentState(Threading.ApartmentState.STA)
+        th.Start()
+        Assert.True(th.Join(120000), "the program did not end")
+        If mexErr IsNot Nothing Then Throw New Exception("in the program: " & mexErr.ToString, mexErr)
+    End Sub
+
+    ''' <summary>Fresh shared objects, made on the thread that runs the program.</summary>
+    Private Sub subObjects()
+        gobjCommDB = New clsCommDB : gobjTenpo = New clsTenpo : gobjBunri = New clsBunri : gobjBumon = New clsBumon
+        gobjTanto = New clsTanto : gobjSystm = New clsSystm : gobjSiire = New clsSiire : gobjMaker = New clsMaker
+        gobjSyohn = New clsSyohn : gobjSyohn_h = New clsSyohn_h : gobjSNAME = New clsSNAME
+        gFrmMs_Get = New FrmMs_Get : gFrm集計明細 = New Frm集計明細 : gFrmプリント範囲 = New Frmプリント範囲
+        gdtbMain = New DataTable : mcnnMate = New Npgsql.NpgsqlConnection
+    End Sub
+
+    Private Sub subShown(ByVal actShown As Action(Of Frmプリント範囲))
+        Dim frm As Frmプリント範囲 = gFrmプリント範囲
+        AddHandler frm.Shown, Sub() frm.BeginInvoke(Sub()
+                                                        Try
+                                                            actShown(frm)
+                                                        Catch ex As Exception
+                                                            mexErr = ex
+                                                        End Try
+                                                        If Not frm.IsDisposed AndAlso frm.Visible Then frm.CntFP.mbtnKey(1).PerformClick()
+                                                    End Sub)
+    End Sub
+End Module
