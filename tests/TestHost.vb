@@ -69,4 +69,39 @@ Friend Module TestHost
                                                         If Not frm.IsDisposed AndAlso frm.Visible Then frm.CntFP.mbtnKey(1).PerformClick()
                                                     End Sub)
     End Sub
+
+    ''' <summary>Runs fnc on the UI thread every 100 ms until it returns True.</summary>
+    Friend Sub subWhen(ByVal fnc As Func(Of Boolean))
+        Dim tmr As New Timer With {.Interval = 100}
+        AddHandler tmr.Tick, Sub() If fnc() Then tmr.Stop()
+        tmr.Start()
+    End Sub
+
+    ''' <summary>Once a dialog titled strTitle is open, presses its button captioned strButton.</summary>
+    Friend Sub subAnswer(ByVal strTitle As String, ByVal strButton As String)
+        subWhen(Function()
+                    Dim frm As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible AndAlso f.Text = strTitle)
+                    Dim btn As Button = If(frm Is Nothing, Nothing, fncButton(frm, strButton))
+                    If btn Is Nothing Then Return False
+                    btn.PerformClick()
+                    Return True
+                End Function)
+    End Sub
+
+    Private Function fncButton(ByVal ctl As Control, ByVal strText As String) As Button
+        For Each c As Control In ctl.Controls
+            If TypeOf c Is Button AndAlso c.Text.Replace("&", "") = strText Then Return CType(c, Button)
+            Dim btn As Button = fncButton(c, strText)
+            If btn IsNot Nothing Then Return btn
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>Runs SQL on the sample database.</summary>
+    Friend Sub subSQL(ByVal strSQL As String)
+        Using cnn As New Npgsql.NpgsqlConnection(fncSettings().Xmlオラクル), cmd As New Npgsql.NpgsqlCommand(strSQL, cnn)
+            cnn.Open()
+            cmd.ExecuteNonQuery()
+        End Using
+    End Sub
 End Module
