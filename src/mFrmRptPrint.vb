@@ -7,6 +7,7 @@ Public Class mFrmRptPrint
     Inherits Form
 
     Private ReadOnly mViewer As New DataDynamics.ActiveReports.Viewer.Viewer With {.Dock = DockStyle.Fill}
+    Friend mrpt As RptYA0231_Out
 
     Public Sub New()
         Text = "印刷プレビュー"
@@ -16,7 +17,8 @@ Public Class mFrmRptPrint
     End Sub
 
     Private Sub mFrmRptPrint_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        Dim rpt As New RptYA0231_Out
+        mrpt = New RptYA0231_Out
+        Dim rpt As RptYA0231_Out = mrpt
         rpt.Run()
         Select Case gintPrintType
             Case 1

@@ -116,18 +116,18 @@ Namespace DataDynamics.ActiveReports
             bmp.SetResolution(sngDpi, sngDpi)
             Using g As Graphics = Graphics.FromImage(bmp)
                 g.Clear(Color.White)
-                g.PageUnit = GraphicsUnit.Inch
                 g.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias
                 For Each it In Items
+                    Dim rc As New RectangleF(it.Bounds.X * sngDpi, it.Bounds.Y * sngDpi, it.Bounds.Width * sngDpi, it.Bounds.Height * sngDpi)
                     Select Case it.Kind
                         Case "Fill"
-                            Using br As New SolidBrush(it.Color) : g.FillRectangle(br, it.Bounds) : End Using
+                            Using br As New SolidBrush(it.Color) : g.FillRectangle(br, rc) : End Using
                         Case "Line"
-                            Using pn As New Pen(Color.Black, 0.01F) : g.DrawLine(pn, it.Bounds.Left, it.Bounds.Top, it.Bounds.Right, it.Bounds.Bottom) : End Using
+                            g.DrawLine(Pens.Black, rc.Left, rc.Top, rc.Right, rc.Bottom)
                         Case Else
-                            Using fnt As New Font("IPAGothic", it.FontSize, GraphicsUnit.Point), sf As New StringFormat With {.LineAlignment = StringAlignment.Center, .FormatFlags = StringFormatFlags.NoWrap}
+                            Using fnt As New Font("IPAGothic", it.FontSize * sngDpi / 72, GraphicsUnit.Pixel), sf As New StringFormat With {.LineAlignment = StringAlignment.Center, .FormatFlags = StringFormatFlags.NoWrap}
                                 sf.Alignment = If(it.Alignment = "Right", StringAlignment.Far, If(it.Alignment = "Center", StringAlignment.Center, StringAlignment.Near))
-                                g.DrawString(it.Text, fnt, Brushes.Black, it.Bounds, sf)
+                                g.DrawString(it.Text, fnt, Brushes.Black, rc, sf)
                             End Using
                     End Select
                 Next
@@ -261,7 +261,7 @@ Namespace DataDynamics.ActiveReports
         Public Sub Run()
             RaiseEvent DataInitialize(Me, EventArgs.Empty)
             Dim lstHeaders = Sections.OfType(Of GroupHeader).ToList()
-            Dim lstFooters = Sections.OfType(Of GroupFooter).Reverse().ToList()
+            Dim lstFooters = Sections.OfType(Of GroupFooter).ToList()
             Dim secDetail = Sections.OfType(Of Detail).FirstOrDefault()
             Dim dicLast As Dictionary(Of String, Object) = Nothing
             Do
