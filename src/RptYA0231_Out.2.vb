@@ -296,7 +296,7 @@ Partial Public Class RptYA0231_Out
                         dtbTitle.Rows.Add(drwNewRow)
                     End If
                     'Add Start 2007.05.07 係（日付）Start
-                    If .gudt項目Data(intK).mintFlag = 10 Or .gudt項目Data(intK).mintFlag = 10 Then
+                    If .gudt項目Data(intK).mintFlag = 10 Or .gudt項目Data(intK).mintFlag = 11 Then
                         intJ = intJ + 1
                         drwNewRow = dtbTitle.NewRow()
                         drwNewRow("POSY") = .gudt項目Data(intK).mintPosY

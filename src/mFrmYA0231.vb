@@ -1897,6 +1897,9 @@ Partial Public Class mFrmYA0231
                     End If
                 End If
             End If
+            If gudt項目Data(19).mintFlag = 10 Or gudt項目Data(19).mintFlag = 11 Then
+                Call sub季節_範囲_To_集計()
+            End If
             ' From here screen item and parameter numbers differ: クラス item 12 → gPara基本(9), 商品 9 →
             ' 10, 担当者 11 → 11, 得意先 10 → 12, レジ 15 → 20, 品番 16 → 26, カラー 17 → 27, サイズ 18 → 28.
             If gudt項目Data(12).mintFlag = 1 Then

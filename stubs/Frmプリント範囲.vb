@@ -67,12 +67,16 @@ Public Class Frmプリント範囲
                 mtxt(i, j) = New NnsTextBox.NnsTextBox With {.Visible = False, .Name = "txt" & i & "_" & j}
                 Dim intId As Integer = If(j = 0 AndAlso mintIds.ContainsKey(i), mintIds(i), i)
                 AddHandler mtxt(i, j).Enter, Sub() RaiseEvent Frmプリント範囲_Got(intId)
-                AddHandler mtxt(i, j).Leave, Sub() RaiseEvent Frmプリント範囲_Lost(intId)
+                Dim intItem As Integer = i
+                AddHandler mtxt(i, j).Leave, Sub()
+                                                 sub入力チェック(intItem)
+                                                 RaiseEvent Frmプリント範囲_Lost(intId)
+                                             End Sub
                 AddHandler mtxt(i, j).TextChanged, Sub() RaiseEvent Frmプリント範囲_Txtchg(intId)
                 Controls.Add(mtxt(i, j))
             Next
             For j As Integer = 0 To 4
-                mlbl(i, j) = New Label With {.Visible = False, .AutoSize = True}
+                mlbl(i, j) = New Label With {.Visible = False, .AutoSize = True, .Name = "lbl" & i & "_" & j}
                 Controls.Add(mlbl(i, j))
             Next
         Next
@@ -121,6 +125,12 @@ Public Class Frmプリント範囲
         glngIni担当者 = Val(gobjCommDB.Xml初期設定.Xml担当者)
         For i As Integer = 1 To 23
             sub項目配置(i, gudt項目Data(i))
+        Next
+        If Val(gobjCommDB.Xml初期設定.Xml処理店舗) <> 99999 Then
+            txt店舗From.Text = CStr(Val(gobjCommDB.Xml初期設定.Xml処理店舗)) : txt店舗From.ReadOnly = True : txt店舗To.Visible = False : mlbl(1, 1).Visible = False
+        End If
+        For Each i As Integer In mintIds.Keys
+            sub選択ボタン(i)
         Next
         sub名称一覧(cbo仕入先from, cbo仕入先To, New clsSiire)
         sub名称一覧(cboメーカーFrom, cboメーカーTo, New clsMaker)
@@ -211,7 +221,17 @@ Public Class Frmプリント範囲
         Next
     End Sub
 
+    ''' <summary>A key raises Frmプリント範囲_Out when Fkey allows it; 13 (担当者) first asks for the operator.</summary>
     Private Sub CntFP_KeyClick(ByVal intKey As Integer) Handles CntFP.KeyClick
+        If intKey = 13 AndAlso Fkey(13) Then
+            Dim str As String = InputBox("担当者番号を入力してください。", "担当者", Format(glngIni担当者, "00000"))
+            Dim lng As Long
+            If Long.TryParse(str, lng) AndAlso lng >= 0 AndAlso lng <= 99999 Then
+                glngIni担当者 = lng
+                CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "00000")
+                CntHP.mcntHP_Disp()
+            End If
+        End If
         If Fkey(intKey) Then RaiseEvent Frmプリント範囲_Out(intKey)
     End Sub
 
@@ -226,11 +246,74 @@ Public Class Frmプリント範囲
         End If
     End Sub
 
+    ''' <summary>
+    ''' An item whose flag is 10 or 11 offers its selection form through a 選択 button in place of
+    ''' From/To; the button takes the item's Got id, and hides once the item's From box shows.
+    ''' </summary>
+    Private Sub sub選択ボタン(ByVal i As Integer)
+        Dim btn As New Button With {.Text = "選択…", .Bounds = mtxt(i, 0).Bounds, .Width = 80, .Name = "btnSel" & i}
+        Dim sub表示 As Action = Sub() btn.Visible = (gudt項目Data(i).mintFlag = 10 OrElse gudt項目Data(i).mintFlag = 11) AndAlso Not mtxt(i, 0).Visible
+        AddHandler mtxt(i, 0).VisibleChanged, Sub() sub表示()
+        AddHandler btn.Enter, Sub() RaiseEvent Frmプリント範囲_Got(mintIds(i))
+        AddHandler btn.Click, Sub()
+                                  If mblnGot選択 Then mblnGot選択 = False : Exit Sub
+                                  Dim objMaster As clsMaster = Nothing
+                                  Dim frm As Frm自由選択 = Nothing
+                                  Select Case i
+                                      Case 1 : frm = gFrm店舗選択 : objMaster = New clsTenpo
+                                      Case 6 : frm = gFrm部門選択 : objMaster = New clsBumon
+                                      Case 7 : frm = gFrm仕入選択 : objMaster = New clsSiire
+                                      Case 8 : frm = gFrmメーカー選択 : objMaster = New clsMaker
+                                      Case Else : frm = gFrm季節選択 : objMaster = New clsKisetu
+                                  End Select
+                                  objMaster.mcnnMate = mcnnMate
+                                  frm.sub表示(objMaster, CInt(Val(gobjCommDB.Xml初期設定.Xml会社)))
+                              End Sub
+        Controls.Add(btn)
+        If gudt項目Data(i).mintFlag = 10 OrElse gudt項目Data(i).mintFlag = 11 Then
+            mtxt(i, 0).Visible = False : mtxt(i, 1).Visible = False : mlbl(i, 1).Visible = False : mlbl(i, 3).Visible = False
+        End If
+        sub表示()
+    End Sub
+    Private mblnGot選択 As Boolean
+    Private ReadOnly mblnErr(23) As Boolean
+
+    ''' <summary>
+    ''' Checks an item's shown boxes: a number within 0 (or a negative initial From) and the item's
+    ''' limit, a real date for date items, and From not above To. An error sets mblnERR_On and shows
+    ''' the item's note; mending it clears both.
+    ''' </summary>
+    Private Sub sub入力チェック(ByVal i As Integer)
+        Dim udt As 項目Data = gudt項目Data(i)
+        Dim blnErr As Boolean = False
+        Dim objVal(1) As IComparable
+        For j As Integer = 0 To 1
+            If Not mtxt(i, j).Visible Then Continue For
+            Dim str As String = mtxt(i, j).Text.Trim
+            Dim lng As Long, dte As Date
+            If i = 16 Then
+                objVal(j) = str
+            ElseIf udt.mintNoteFlag = 2 Then
+                If Date.TryParseExact(str, {"yyyy/MM/dd", "yyyyMMdd", "yyyy/MM", "yyyyMM"}, Nothing, Globalization.DateTimeStyles.None, dte) Then objVal(j) = dte Else blnErr = True
+            ElseIf Long.TryParse(str, lng) AndAlso lng <= udt.mlngInitTo AndAlso lng >= Math.Min(0, udt.mlngInitFrom) Then
+                objVal(j) = lng
+            Else
+                blnErr = True
+            End If
+        Next
+        If Not blnErr AndAlso objVal(0) IsNot Nothing AndAlso objVal(1) IsNot Nothing AndAlso objVal(0).CompareTo(objVal(1)) > 0 Then blnErr = True
+        mblnErr(i) = blnErr
+        mlbl(i, 4).ForeColor = Color.Red
+        mlbl(i, 4).Text = If(blnErr, udt.mstrMemo1.Trim, "")
+        mblnERR_On = mblnErr.Contains(True)
+    End Sub
+
     Public Sub Sub店舗自由選択()
         gFrm店舗選択.sub表示(New clsTenpo With {.mcnnMate = mcnnMate}, CInt(Val(gobjCommDB.Xml初期設定.Xml会社)))
     End Sub
 
     Public Sub Sub季節自由選択()
+        mblnGot選択 = ActiveControl IsNot Nothing AndAlso ActiveControl.Name = "btnSel19"
         gFrm季節選択.sub表示(New clsKisetu With {.mcnnMate = mcnnMate}, CInt(Val(gobjCommDB.Xml初期設定.Xml会社)))
     End Sub
 End Class

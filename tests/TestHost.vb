@@ -7,7 +7,7 @@ Friend Module TestHost
     Friend ReadOnly gstrSetting As String = gstrDir & "/INI/Setting.xml"
     Friend ReadOnly gstr画面定義 As String = gstrDir & "/INI/YA0231_発注残管理表.xml"
 
-    ''' <summary>Writes the settings file: the sample database, store 99999, operator 42.</summary>
+    ''' <summary>Writes the settings file (sample database, store 99999, operator 42) and drops the screen definition.</summary>
     Friend Sub subSettings(Optional ByVal actEdit As Action(Of Xml初期設定Data) = Nothing)
         Dim c As New clsCommDB With {.mstrPATH = gstrDir}
         With c.Xml初期設定
@@ -17,6 +17,7 @@ Friend Module TestHost
         End With
         actEdit?.Invoke(c.Xml初期設定)
         c.psb共通終了()
+        IO.File.Delete(gstr画面定義)
     End Sub
 
     Friend Function fncSettings() As Xml初期設定Data
@@ -25,10 +26,13 @@ Friend Module TestHost
         Return c.Xml初期設定
     End Function
 
-    ''' <summary>Starts the program; actShown runs on the UI thread once the range screen shows.</summary>
+    ''' <summary>
+    ''' Starts the program; actStart runs on the UI thread before it, actShown once the range screen
+    ''' shows. F1 then ends it.
+    ''' </summary>
     Private mexErr As Exception
 
-    Friend Sub subRun(ByVal actShown As Action(Of Frmプリント範囲))
+    Friend Sub subRun(ByVal actShown As Action(Of Frmプリント範囲), Optional ByVal actStart As Action(Of Frmプリント範囲) = Nothing)
         mexErr = Nothing
         Dim th As New Threading.Thread(Sub()
                                            Try
@@ -38,7 +42,12 @@ Friend Module TestHost
                                                                                        End Sub
                                                subObjects()
                                                subShown(actShown)
+                                               actStart?.Invoke(gFrmプリント範囲)
+                                               Dim frms() As Form = {gFrmプリント範囲, gFrm集計明細, gFrmMs_Get, gFrmプリント範囲.gFrm店舗選択, gFrmプリント範囲.gFrm部門選択,
+                                                                     gFrmプリント範囲.gFrm仕入選択, gFrmプリント範囲.gFrmメーカー選択, gFrmプリント範囲.gFrm季節選択}
                                                modYA0231.Main()
+                                               ' disposed here, not by the finalizer, which would meet their fonts already freed
+                                               For Each frm In frms.Concat(Application.OpenForms.Cast(Of Form).ToArray()) : frm.Dispose() : Next
                                            Catch ex As Exception
                                                mexErr = If(mexErr, ex)
                                            End Try
@@ -103,5 +112,17 @@ Friend Module TestHost
             cnn.Open()
             cmd.ExecuteNonQuery()
         End Using
+    End Sub
+
+    ''' <summary>Lets the program write the default screen definition, then replaces text pairs in it.</summary>
+    Friend Sub sub画面定義(ByVal ParamArray strPairs() As String)
+        subRun(Sub(f) f.Refresh())
+        Dim enc As Text.Encoding = Text.Encoding.GetEncoding("Shift_JIS")
+        Dim str As String = IO.File.ReadAllText(gstr画面定義, enc)
+        For i As Integer = 0 To strPairs.Length - 1 Step 2
+            Assert.Contains(strPairs(i), str)
+            str = str.Replace(strPairs(i), strPairs(i + 1))
+        Next
+        IO.File.WriteAllText(gstr画面定義, str, enc)
     End Sub
 End Module
