@@ -238,6 +238,9 @@ Partial Public Class mFrmYA0231
         mstrCommand = Command()
 
         Call subXml_画面定義_Read()
+        ' A definition file that cannot be read closes this form inside the call above, and
+        ' FormClosed has then released the shared objects.
+        If gobjCommDB Is Nothing Then Exit Sub
 
         'システムマスター取得
         gobjSystm.subシステム_Clear_All()
@@ -263,6 +266,10 @@ Partial Public Class mFrmYA0231
     ''' shown modally here, and afterwards this form closes itself.
     ''' </summary>
     Private Sub FrmYA0231_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        'Loadで閉じた場合
+        If gFrmプリント範囲 Is Nothing Then
+            Exit Sub
+        End If
         With gFrmプリント範囲
             '各MDIコントロールモジュールに定義されているイベント呼出変数
             AddHandler .Frmプリント範囲_ShownGo, AddressOf gFrmプリント範囲_ShownGo
