@@ -3,13 +3,10 @@ Public Class DefinitionTest
     Public Sub SettingsDialogSavesPrinterUsedAtNextStart()
         subSettings()
         subRun(Sub(f)
-                   subWhen(Function()
-                               Dim frm As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Visible AndAlso x.Text = "YA0231 設定")
-                               If frm Is Nothing Then Return False
-                               frm.Controls("txtPrinter").Text = "PRN2"
-                               CType(frm.Controls("btnSave"), Button).PerformClick()
-                               Return True
-                           End Function)
+                   subWhenShown("YA0231 設定", Sub(frm)
+                                                 frm.Controls("txtPrinter").Text = "PRN2"
+                                                 CType(frm.Controls("btnSave"), Button).PerformClick()
+                                             End Sub)
                    f.CntFP.mbtnKey(17).PerformClick()
                End Sub)
         Assert.Contains("<Xmlプリンター>PRN2</Xmlプリンター>", IO.File.ReadAllText(gstr画面定義, Text.Encoding.GetEncoding("Shift_JIS")))
@@ -27,9 +24,7 @@ Public Class DefinitionTest
 
     <Fact>
     Public Sub HandEditedHeadingShowsInCsv()
-        Dim strDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "ya0231def")
-        If IO.Directory.Exists(strDir) Then IO.Directory.Delete(strDir, True)
-        IO.Directory.CreateDirectory(strDir)
+        Dim strDir As String = fncTempDir("ya0231def")
         subSettings(Sub(x) x.XmlCSV_WRITE_PATH = strDir)
         sub画面定義("Dummy,アイテム,,期間発注計", "Dummy,品目,,期間発注計")
         subRun(Sub(f)
@@ -37,7 +32,7 @@ Public Class DefinitionTest
                    subAnswer("発注残管理表(ｱｲﾃﾑ)ＣＳＶ書出し", "Save")
                    f.CntFP.mbtnKey(8).PerformClick()
                End Sub)
-        Dim strLines() As String = IO.File.ReadAllLines(IO.Path.Combine(strDir, "発注残管理表(ｱｲﾃﾑ)_YA0231.csv"), Text.Encoding.GetEncoding("Shift_JIS"))
+        Dim strLines() As String = fncCsvLines(strDir)
         Assert.StartsWith("店舗,店舗名称,仕入先,仕入先名称,品目,品目名称,9月_発注足数,", strLines(1))
     End Sub
 
@@ -48,13 +43,10 @@ Public Class DefinitionTest
         Dim blnMsg, blnShown As Boolean
         subRun(Sub(f) blnShown = True,
                Sub(f)
-                   subWhen(Function()
-                               Dim frm As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Visible AndAlso x.Text = "YA0231")
-                               If frm Is Nothing Then Return False
-                               blnMsg = True
-                               frm.Close()
-                               Return True
-                           End Function)
+                   subWhenShown("YA0231", Sub(frm)
+                                               blnMsg = True
+                                               frm.Close()
+                                           End Sub)
                End Sub)
         Assert.True(blnMsg)
         Assert.False(blnShown)

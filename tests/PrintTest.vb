@@ -1,9 +1,7 @@
 Public Class PrintTest
     <Fact>
     Public Sub F7WritesReportPagesToPdf()
-        Dim strDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "ya0231pdf")
-        If IO.Directory.Exists(strDir) Then IO.Directory.Delete(strDir, True)
-        IO.Directory.CreateDirectory(strDir)
+        Dim strDir As String = fncTempDir("ya0231pdf")
         subSettings(Sub(x) x.XmlPDF_PATH = strDir)
         subRun(Sub(f)
                    f.txt日付From.Text = "2026/12/16"

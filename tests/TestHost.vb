@@ -86,16 +86,31 @@ Friend Module TestHost
         tmr.Start()
     End Sub
 
-    ''' <summary>Once a dialog titled strTitle is open, presses its button captioned strButton.</summary>
-    Friend Sub subAnswer(ByVal strTitle As String, ByVal strButton As String)
+    ''' <summary>Once a form titled strTitle is open, hands it to act.</summary>
+    Friend Sub subWhenShown(ByVal strTitle As String, ByVal act As Action(Of Form))
         subWhen(Function()
                     Dim frm As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible AndAlso f.Text = strTitle)
-                    Dim btn As Button = If(frm Is Nothing, Nothing, fncButton(frm, strButton))
-                    If btn Is Nothing Then Return False
-                    btn.PerformClick()
-                    Return True
+                    If frm IsNot Nothing Then act(frm)
+                    Return frm IsNot Nothing
                 End Function)
     End Sub
+
+    ''' <summary>Once a dialog titled strTitle is open, presses its button captioned strButton.</summary>
+    Friend Sub subAnswer(ByVal strTitle As String, ByVal strButton As String)
+        subWhenShown(strTitle, Sub(frm) fncButton(frm, strButton).PerformClick())
+    End Sub
+
+    ''' <summary>An empty folder under the temporary folder.</summary>
+    Friend Function fncTempDir(ByVal strName As String) As String
+        Dim strDir As String = IO.Path.Combine(IO.Path.GetTempPath(), strName)
+        If IO.Directory.Exists(strDir) Then IO.Directory.Delete(strDir, True)
+        IO.Directory.CreateDirectory(strDir)
+        Return strDir
+    End Function
+
+    Friend Function fncCsvLines(ByVal strDir As String) As String()
+        Return IO.File.ReadAllLines(IO.Path.Combine(strDir, "発注残管理表(ｱｲﾃﾑ)_YA0231.csv"), Text.Encoding.GetEncoding("Shift_JIS"))
+    End Function
 
     Private Function fncButton(ByVal ctl As Control, ByVal strText As String) As Button
         For Each c As Control In ctl.Controls
