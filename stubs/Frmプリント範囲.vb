@@ -251,7 +251,7 @@ Public Class Frmプリント範囲
     ''' From/To; the button takes the item's Got id, and hides once the item's From box shows.
     ''' </summary>
     Private Sub sub選択ボタン(ByVal i As Integer)
-        Dim btn As New Button With {.Text = "選択…", .Bounds = mtxt(i, 0).Bounds, .Width = 80, .Name = "btnSel" & i}
+        Dim btn As New Button With {.Text = "選択", .Bounds = New Rectangle(mtxt(i, 0).Left, mtxt(i, 0).Top - 2, 80, 26), .Name = "btnSel" & i}
         Dim sub表示 As Action = Sub() btn.Visible = (gudt項目Data(i).mintFlag = 10 OrElse gudt項目Data(i).mintFlag = 11) AndAlso Not mtxt(i, 0).Visible
         AddHandler mtxt(i, 0).VisibleChanged, Sub() sub表示()
         AddHandler btn.Enter, Sub() RaiseEvent Frmプリント範囲_Got(mintIds(i))
