@@ -11,10 +11,8 @@ Public Class CntHP
         Height = 60 : Dock = DockStyle.Top : BackColor = Color.Navy
         Dim intX() As Integer = {10, 10, 900, 420, 490, 560, 630, 700, 770, 0, 0, 840}
         For i As Integer = 0 To 11
-            mlbl(i) = New Label With {.AutoSize = True, .ForeColor = Color.White, .Location = New Point(intX(i), If(i = 0, 4, 36)), .Name = "lblHP" & i}
+            mlbl(i) = New Label With {.AutoSize = True, .ForeColor = Color.White, .Location = New Point(intX(i), If(i = 0 OrElse i = 2, 4, 36)), .Name = "lblHP" & i}
             If i = 0 Then mlbl(i).Font = New Font(Font.FontFamily, 14, FontStyle.Bold)
-            If i = 1 Then mlbl(i).Location = New Point(10, 36)
-            If i = 2 Then mlbl(i).Location = New Point(900, 4)
             Controls.Add(mlbl(i))
         Next
         mcntHP_Init()
