@@ -26,10 +26,13 @@ Public Class mFrmRptPrint
                 mViewer.Document = rpt.Document
             Case 2
                 rpt.Document.Print(If(gstrPrinterNm.Trim = "", gstrIniプリンター, gstrPrinterNm.Trim))
-                BeginInvoke(New MethodInvoker(AddressOf Close))
             Case 3
                 rpt.Document.ExportPdf(gobjCommDB.mstrCSV_Write_File_Name)
-                BeginInvoke(New MethodInvoker(AddressOf Close))
         End Select
+    End Sub
+
+    ''' <summary>After printing or the PDF, the dialog closes itself once it shows.</summary>
+    Private Sub mFrmRptPrint_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        If gintPrintType <> 1 Then DialogResult = DialogResult.OK
     End Sub
 End Class
