@@ -233,6 +233,8 @@ Public Class Frmプリント範囲
             End If
         End If
         If Fkey(intKey) Then RaiseEvent Frmプリント範囲_Out(intKey)
+        ' a dialog the key opened took the keyboard focus; without a window manager nothing gives it back
+        If Visible AndAlso ActiveControl IsNot Nothing Then ActiveControl.Focus()
     End Sub
 
     Private Sub Frmプリント範囲_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
