@@ -127,7 +127,7 @@ Public Class Frmプリント範囲
             sub項目配置(i, gudt項目Data(i))
         Next
         If Val(gobjCommDB.Xml初期設定.Xml処理店舗) <> 99999 Then
-            txt店舗From.Text = CStr(Val(gobjCommDB.Xml初期設定.Xml処理店舗)) : txt店舗From.ReadOnly = True : txt店舗To.Visible = False : mlbl(1, 1).Visible = False
+            txt店舗From.ReadOnly = True : txt店舗To.Visible = False : mlbl(1, 1).Visible = False
         End If
         For Each i As Integer In mintIds.Keys
             sub選択ボタン(i)
@@ -136,7 +136,39 @@ Public Class Frmプリント範囲
         sub名称一覧(cboメーカーFrom, cboメーカーTo, New clsMaker)
         For g As Integer = 1 To 3 : subGroup配置(gudtラジオボックス項目Data(g), mrbn, (g - 1) * 8) : Next
         For g As Integer = 1 To 2 : subGroup配置(gudtチェックボックス項目Data(g), mchk, (g - 1) * 8) : Next
+        sub初期値()
         subFkey_Function()
+    End Sub
+
+    ''' <summary>
+    ''' Every item's initial From/To (基準日付 today, a fixed store in the store box) and the radio
+    ''' and check groups' states from the definition.
+    ''' </summary>
+    Private Sub sub初期値()
+        For i As Integer = 1 To 23
+            Dim udt As 項目Data = gudt項目Data(i)
+            If i = 16 Then
+                mtxt(i, 0).Text = udt.mstrInitFrom.Trim : mtxt(i, 1).Text = udt.mstrInitTo
+            ElseIf udt.mintNoteFlag = 2 Then
+                mtxt(i, 0).Text = If(udt.mintNnsMaxByte >= 10, Format(Now, "yyyy/MM/dd"), Format(Now, "yyyyMMdd"))
+                mtxt(i, 1).Text = mtxt(i, 0).Text
+            Else
+                mtxt(i, 0).Text = CStr(udt.mlngInitFrom) : mtxt(i, 1).Text = CStr(udt.mlngInitTo)
+            End If
+        Next
+        If Val(gobjCommDB.Xml初期設定.Xml処理店舗) <> 99999 Then txt店舗From.Text = CStr(Val(gobjCommDB.Xml初期設定.Xml処理店舗))
+        For g As Integer = 1 To 3 : subGroup初期値(gudtラジオボックス項目Data(g), mrbn, (g - 1) * 8) : Next
+        For g As Integer = 1 To 2 : subGroup初期値(gudtチェックボックス項目Data(g), mchk, (g - 1) * 8) : Next
+    End Sub
+
+    ''' <summary>F3 中止: the screen starts anew as at its start; then the host places the focus.</summary>
+    Private Sub sub中止()
+        sub初期値()
+        For Each cbo As ComboBox In {cbo仕入先from, cbo仕入先To, cboメーカーFrom, cboメーカーTo} : cbo.SelectedIndex = -1 : Next
+        For Each frm As Frm自由選択 In {gFrm店舗選択, gFrm部門選択, gFrm仕入選択, gFrmメーカー選択, gFrm季節選択} : frm.sub選択解除() : Next
+        For i As Integer = 1 To 23 : mblnErr(i) = False : mlbl(i, 4).Text = "" : Next
+        mblnERR_On = False
+        RaiseEvent Frmプリント範囲_Disp_New_Go()
     End Sub
 
     Private Sub Frmプリント範囲_Shown(sender As Object, e As EventArgs) Handles Me.Shown
@@ -148,14 +180,6 @@ Public Class Frmプリント範囲
         Dim blnShow As Boolean = udt.mintFlag <> 0
         Dim intW As Integer = Math.Max(udt.mintNnsMaxByte, 2) * 8 + 8
         Dim intY As Integer = udt.mintPosY
-        If i = 16 Then
-            mtxt(i, 0).Text = udt.mstrInitFrom.Trim : mtxt(i, 1).Text = udt.mstrInitTo
-        ElseIf udt.mintNoteFlag = 2 Then
-            mtxt(i, 0).Text = If(udt.mintNnsMaxByte >= 10, Format(Now, "yyyy/MM/dd"), Format(Now, "yyyyMMdd"))
-            mtxt(i, 1).Text = mtxt(i, 0).Text
-        Else
-            mtxt(i, 0).Text = CStr(udt.mlngInitFrom) : mtxt(i, 1).Text = CStr(udt.mlngInitTo)
-        End If
         mtxt(i, 0).MaxLength = Math.Max(udt.mintNnsMaxByte, 1) : mtxt(i, 1).MaxLength = mtxt(i, 0).MaxLength
         mlbl(i, 0).Text = udt.mstrName.Trim.Replace("*", "") : mlbl(i, 0).Location = New Point(udt.mintPosX - 180, intY + 3)
         mtxt(i, 0).SetBounds(udt.mintPosX, intY, intW, 22)
@@ -192,7 +216,14 @@ Public Class Frmプリント範囲
             gbx.Controls.Add(b)
             b.Text = CStr(obj(3)) : b.Location = New Point(CInt(obj(1)), CInt(obj(2)))
             b.Visible = CBool(obj(0))
-            If TypeOf b Is RadioButton Then CType(b, RadioButton).Checked = CBool(obj(4)) Else CType(b, CheckBox).Checked = CBool(obj(4))
+        Next
+    End Sub
+
+    Private Sub subGroup初期値(ByVal udt As チェックボックス項目Data, ByVal btn() As ButtonBase, ByVal intBase As Integer)
+        If udt.mintFlag <> 1 Then Exit Sub
+        For k As Integer = 1 To 8
+            Dim b As ButtonBase = btn(intBase + k)
+            If TypeOf b Is RadioButton Then CType(b, RadioButton).Checked = CBool(udt.fncButton(k)(4)) Else CType(b, CheckBox).Checked = CBool(udt.fncButton(k)(4))
         Next
     End Sub
 
@@ -233,6 +264,7 @@ Public Class Frmプリント範囲
             End If
         End If
         If Fkey(intKey) Then RaiseEvent Frmプリント範囲_Out(intKey)
+        If intKey = 3 AndAlso Fkey(3) Then sub中止()
         ' a dialog the key opened took the keyboard focus; without a window manager nothing gives it back
         If Visible AndAlso ActiveControl IsNot Nothing Then ActiveControl.Focus()
     End Sub

@@ -42,6 +42,11 @@ Public Class Frm自由選択
             For i As Integer = 0 To mudtSET.Length - 1 : mudtSET(i).blnSEL = mlst.GetItemChecked(i) : Next
         End If
     End Sub
+
+    ''' <summary>Clears every tick (F3 中止).</summary>
+    Public Sub sub選択解除()
+        For i As Integer = 0 To mudtSET.Length - 1 : mudtSET(i).blnSEL = False : mlst.SetItemChecked(i, False) : Next
+    End Sub
 End Class
 
 Public Class Frm店舗選択 : Inherits Frm自由選択
