@@ -1632,6 +1632,7 @@ Partial Public Class mFrmYA0231
                     '設定画面呼び出し
                     FS = New FrmYA0231_設定
                     FS.ShowDialog()
+                    FS.Dispose()
                     FS = Nothing
                     .CntFP.cntsubFP_Disp(1)
 
@@ -1655,6 +1656,7 @@ Partial Public Class mFrmYA0231
                             ' set just before fPrint is shown.
                             gintPrintType = 1
                             fPrint.ShowDialog()
+                            fPrint.Dispose()
                             fPrint = Nothing
                         End If
                     End If
@@ -1677,6 +1679,7 @@ Partial Public Class mFrmYA0231
                             gFrmプリント範囲.CntFP.Refresh()
 
                             fPrint.ShowDialog()
+                            fPrint.Dispose()
                             fPrint = Nothing
 
                             With gobjCommDB
@@ -1711,6 +1714,7 @@ Partial Public Class mFrmYA0231
 
                                 gintPrintType = 3
                                 fPrint.ShowDialog()
+                                fPrint.Dispose()
                                 fPrint = Nothing
                             Else
 

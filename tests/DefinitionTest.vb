@@ -2,13 +2,16 @@ Public Class DefinitionTest
     <Fact>
     Public Sub SettingsDialogSavesPrinterUsedAtNextStart()
         subSettings()
+        Dim frmSettings As Form = Nothing
         subRun(Sub(f)
                    subWhenShown("YA0231 設定", Sub(frm)
+                                                 frmSettings = frm
                                                  frm.Controls("txtPrinter").Text = "PRN2"
                                                  CType(frm.Controls("btnSave"), Button).PerformClick()
                                              End Sub)
                    f.CntFP.mbtnKey(17).PerformClick()
                End Sub)
+        Assert.True(frmSettings.IsDisposed, "the closed dialog is disposed")
         Assert.Contains("<Xmlプリンター>PRN2</Xmlプリンター>", IO.File.ReadAllText(gstr画面定義, Text.Encoding.GetEncoding("Shift_JIS")))
         Dim strDir As String = IO.Path.Combine(gstrDir, "printers", "PRN2")
         If IO.Directory.Exists(strDir) Then IO.Directory.Delete(strDir, True)
