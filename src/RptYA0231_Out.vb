@@ -6,7 +6,7 @@ Public Class RptYA0231_Out
     ''' This is the shading counter. Detail_Format shades even values, and GrpHSUB_Format resets it
     ''' per group.
     ''' </summary>
-    Dim i As Integer = 1
+    Dim mint背景色Cnt As Integer = 1
     ''' <summary>
     ''' The row count is read once, when the report object is created. Rows added to gdtbMain after
     ''' that are never fetched.
@@ -14,7 +14,7 @@ Public Class RptYA0231_Out
     Private mintDitailMax As Integer = gdtbMain.Rows.Count
     Private Row As DataRow
 
-    Private Sub RptMT2113_Out_DataInitialize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DataInitialize
+    Private Sub RptYA0231_Out_DataInitialize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DataInitialize
 
         If gintIniTotalPage = 1 Then
             Label6.Left = 9.66
@@ -73,7 +73,7 @@ Public Class RptYA0231_Out
         Fields.Add("KOSU_8")
         Fields.Add("DKEI_8")
 
-        i = 0
+        mint背景色Cnt = 0
 
         Fields("TITLE").Value = gHeaderTitle
         Fields("PGMID").Value = gstrPGMID
@@ -90,16 +90,7 @@ Public Class RptYA0231_Out
 
     End Sub
 
-    Private Sub RptMT2113_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
-
-
-        Dim intColMAX As Integer
-        Dim intColCNT As Integer
-
-        intColMAX = gdtbMain.Columns.Count
-
-        '行サマリーの列数取得
-        intColCNT = 0
+    Private Sub RptYA0231_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
 
         ' With an empty gdtbMain the first fetch already ends the report, and no detail row
         ' prints.
@@ -180,12 +171,12 @@ Public Class RptYA0231_Out
 
     Private Sub Detail_Format(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Detail.Format
         '--明細行毎に背景色を交互に変える。
-        If (i Mod 2) = 0 Then
+        If (mint背景色Cnt Mod 2) = 0 Then
             Detail.BackColor = System.Drawing.Color.WhiteSmoke
         Else
             Detail.BackColor = System.Drawing.Color.White
         End If
-        i = i + 1
+        mint背景色Cnt = mint背景色Cnt + 1
     End Sub
 
     ''' <summary>
@@ -193,6 +184,6 @@ Public Class RptYA0231_Out
     ''' WhiteSmoke.
     ''' </summary>
     Private Sub GrpHSUB_Format(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GrpHSUB.Format
-        i = 1
+        mint背景色Cnt = 1
     End Sub
 End Class

@@ -619,8 +619,6 @@ Partial Public Class RptYA0231_Out
     Private Sub Sub検索条件設定(ByVal dtbTitle As DataTable, ByVal intmax As Integer)
 
         Dim drwTitle As DataRow
-        ' This local i hides the report's shading counter of the same name, so this loop leaves
-        ' row shading untouched.
         Dim i As Integer
 
         ' Rows past index 9 match no Case and are skipped, so at most ten criteria print. Rows(i)
