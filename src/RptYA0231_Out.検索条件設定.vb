@@ -286,11 +286,11 @@ Partial Public Class RptYA0231_Out
                         ' The text is read from the search form at the moment the report
                         ' initializes. Changes made on the form afterwards do not reach this
                         ' header.
-                        drwNewRow("FROM") = CType(gFrmプリント範囲.txt店舗From, System.Windows.Forms.TextBox).Text
+                        drwNewRow("FROM") = gFrmプリント範囲.txt店舗From.Text
                         ' A To range is recorded only for all stores (99999). Otherwise TO and
                         ' TOFLAG keep their defaults, and only the From store prints.
                         If gintIni処理店舗 = 99999 Then
-                            drwNewRow("TO") = CType(gFrmプリント範囲.txt店舗To, System.Windows.Forms.TextBox).Text
+                            drwNewRow("TO") = gFrmプリント範囲.txt店舗To.Text
                             drwNewRow("TOFLAG") = .gudt項目Data(intK).mintToTxtFlag
                         End If
                         dtbTitle.Rows.Add(drwNewRow)
@@ -315,8 +315,8 @@ Partial Public Class RptYA0231_Out
                         drwNewRow = dtbTitle.NewRow()
                         drwNewRow("POSY") = .gudt項目Data(intK).mintPosY
                         drwNewRow("NAME") = Replace(.gudt項目Data(intK).mstrName, "*", "")
-                        drwNewRow("FROM") = CType(gFrmプリント範囲.txt年月From, System.Windows.Forms.TextBox).Text
-                        drwNewRow("TO") = CType(gFrmプリント範囲.txt年月To, System.Windows.Forms.TextBox).Text
+                        drwNewRow("FROM") = gFrmプリント範囲.txt年月From.Text
+                        drwNewRow("TO") = gFrmプリント範囲.txt年月To.Text
                         ' TOFLAG from the item setup decides whether the To half prints. A To
                         ' value is stored even when TOFLAG is 0, and it is then not shown.
                         drwNewRow("TOFLAG") = .gudt項目Data(intK).mintToTxtFlag
@@ -328,11 +328,11 @@ Partial Public Class RptYA0231_Out
                         drwNewRow = dtbTitle.NewRow()
                         drwNewRow("POSY") = .gudt項目Data(intK).mintPosY
                         drwNewRow("NAME") = Replace(.gudt項目Data(intK).mstrName, "*", "")
-                        drwNewRow("FROM") = CType(gFrmプリント範囲.txt日付From, System.Windows.Forms.TextBox).Text
+                        drwNewRow("FROM") = gFrmプリント範囲.txt日付From.Text
                         ' A hidden To box means a single date. TO and TOFLAG then stay at their
                         ' defaults, and only From prints.
-                        If CType(gFrmプリント範囲.txt日付To, System.Windows.Forms.TextBox).Visible = True Then
-                            drwNewRow("TO") = CType(gFrmプリント範囲.txt日付To, System.Windows.Forms.TextBox).Text
+                        If gFrmプリント範囲.txt日付To.Visible = True Then
+                            drwNewRow("TO") = gFrmプリント範囲.txt日付To.Text
                             drwNewRow("TOFLAG") = .gudt項目Data(intK).mintToTxtFlag
                         End If
                         dtbTitle.Rows.Add(drwNewRow)
@@ -343,8 +343,8 @@ Partial Public Class RptYA0231_Out
                         drwNewRow = dtbTitle.NewRow()
                         drwNewRow("POSY") = .gudt項目Data(intK).mintPosY
                         drwNewRow("NAME") = Replace(.gudt項目Data(intK).mstrName, "*", "")
-                        drwNewRow("FROM") = CType(gFrmプリント範囲.txt大分類From, System.Windows.Forms.TextBox).Text
-                        drwNewRow("TO") = CType(gFrmプリント範囲.txt大分類To, System.Windows.Forms.TextBox).Text
+                        drwNewRow("FROM") = gFrmプリント範囲.txt大分類From.Text
+                        drwNewRow("TO") = gFrmプリント範囲.txt大分類To.Text
                         drwNewRow("TOFLAG") = .gudt項目Data(intK).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNewRow)
                     End If
@@ -354,8 +354,8 @@ Partial Public Class RptYA0231_Out
                         drwNewRow = dtbTitle.NewRow()
                         drwNewRow("POSY") = .gudt項目Data(intK).mintPosY
                         drwNewRow("NAME") = Replace(.gudt項目Data(intK).mstrName, "*", "")
-                        drwNewRow("FROM") = CType(gFrmプリント範囲.txt分類From, System.Windows.Forms.TextBox).Text
-                        drwNewRow("TO") = CType(gFrmプリント範囲.txt分類To, System.Windows.Forms.TextBox).Text
+                        drwNewRow("FROM") = gFrmプリント範囲.txt分類From.Text
+                        drwNewRow("TO") = gFrmプリント範囲.txt分類To.Text
                         drwNewRow("TOFLAG") = .gudt項目Data(intK).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNewRow)
                     End If
@@ -365,8 +365,8 @@ Partial Public Class RptYA0231_Out
                         drwNewRow = dtbTitle.NewRow()
                         drwNewRow("POSY") = .gudt項目Data(intK).mintPosY
                         drwNewRow("NAME") = Replace(.gudt項目Data(intK).mstrName, "*", "")
-                        drwNewRow("FROM") = CType(gFrmプリント範囲.txt部門From, System.Windows.Forms.TextBox).Text
-                        drwNewRow("TO") = CType(gFrmプリント範囲.txt部門To, System.Windows.Forms.TextBox).Text
+                        drwNewRow("FROM") = gFrmプリント範囲.txt部門From.Text
+                        drwNewRow("TO") = gFrmプリント範囲.txt部門To.Text
                         drwNewRow("TOFLAG") = .gudt項目Data(intK).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNewRow)
                     End If
@@ -388,8 +388,8 @@ Partial Public Class RptYA0231_Out
                         drwNewRow = dtbTitle.NewRow()
                         drwNewRow("POSY") = .gudt項目Data(intK).mintPosY
                         drwNewRow("NAME") = Replace(.gudt項目Data(intK).mstrName, "*", "")
-                        drwNewRow("FROM") = CType(gFrmプリント範囲.txt仕入先From, System.Windows.Forms.TextBox).Text
-                        drwNewRow("TO") = CType(gFrmプリント範囲.txt仕入先To, System.Windows.Forms.TextBox).Text
+                        drwNewRow("FROM") = gFrmプリント範囲.txt仕入先From.Text
+                        drwNewRow("TO") = gFrmプリント範囲.txt仕入先To.Text
                         drwNewRow("TOFLAG") = .gudt項目Data(intK).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNewRow)
                     End If
@@ -410,8 +410,8 @@ Partial Public Class RptYA0231_Out
                         drwNewRow = dtbTitle.NewRow()
                         drwNewRow("POSY") = .gudt項目Data(intK).mintPosY
                         drwNewRow("NAME") = Replace(.gudt項目Data(intK).mstrName, "*", "")
-                        drwNewRow("FROM") = CType(gFrmプリント範囲.txtメーカーFrom, System.Windows.Forms.TextBox).Text
-                        drwNewRow("TO") = CType(gFrmプリント範囲.txtメーカーTo, System.Windows.Forms.TextBox).Text
+                        drwNewRow("FROM") = gFrmプリント範囲.txtメーカーFrom.Text
+                        drwNewRow("TO") = gFrmプリント範囲.txtメーカーTo.Text
                         drwNewRow("TOFLAG") = .gudt項目Data(intK).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNewRow)
                     End If
@@ -431,8 +431,8 @@ Partial Public Class RptYA0231_Out
                         drwNewRow = dtbTitle.NewRow()
                         drwNewRow("POSY") = .gudt項目Data(intK).mintPosY
                         drwNewRow("NAME") = Replace(.gudt項目Data(intK).mstrName, "*", "")
-                        drwNewRow("FROM") = CType(gFrmプリント範囲.txt商品From, System.Windows.Forms.TextBox).Text
-                        drwNewRow("TO") = CType(gFrmプリント範囲.txt商品To, System.Windows.Forms.TextBox).Text
+                        drwNewRow("FROM") = gFrmプリント範囲.txt商品From.Text
+                        drwNewRow("TO") = gFrmプリント範囲.txt商品To.Text
                         drwNewRow("TOFLAG") = .gudt項目Data(intK).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNewRow)
                     End If
@@ -442,8 +442,8 @@ Partial Public Class RptYA0231_Out
                         drwNewRow = dtbTitle.NewRow()
                         drwNewRow("POSY") = .gudt項目Data(intK).mintPosY
                         drwNewRow("NAME") = Replace(.gudt項目Data(intK).mstrName, "*", "")
-                        drwNewRow("FROM") = CType(gFrmプリント範囲.txt得意先From, System.Windows.Forms.TextBox).Text
-                        drwNewRow("TO") = CType(gFrmプリント範囲.txt得意先To, System.Windows.Forms.TextBox).Text
+                        drwNewRow("FROM") = gFrmプリント範囲.txt得意先From.Text
+                        drwNewRow("TO") = gFrmプリント範囲.txt得意先To.Text
                         drwNewRow("TOFLAG") = .gudt項目Data(intK).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNewRow)
                     End If
@@ -453,8 +453,8 @@ Partial Public Class RptYA0231_Out
                         drwNewRow = dtbTitle.NewRow()
                         drwNewRow("POSY") = .gudt項目Data(intK).mintPosY
                         drwNewRow("NAME") = Replace(.gudt項目Data(intK).mstrName, "*", "")
-                        drwNewRow("FROM") = CType(gFrmプリント範囲.txt担当者From, System.Windows.Forms.TextBox).Text
-                        drwNewRow("TO") = CType(gFrmプリント範囲.txt担当者To, System.Windows.Forms.TextBox).Text
+                        drwNewRow("FROM") = gFrmプリント範囲.txt担当者From.Text
+                        drwNewRow("TO") = gFrmプリント範囲.txt担当者To.Text
                         drwNewRow("TOFLAG") = .gudt項目Data(intK).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNewRow)
                     End If
@@ -466,8 +466,8 @@ Partial Public Class RptYA0231_Out
                         drwNewRow = dtbTitle.NewRow()
                         drwNewRow("POSY") = .gudt項目Data(intK).mintPosY
                         drwNewRow("NAME") = Replace(.gudt項目Data(intK).mstrName, "*", "")
-                        drwNewRow("FROM") = CType(gFrmプリント範囲.txtクラスFrom, System.Windows.Forms.TextBox).Text
-                        drwNewRow("TO") = CType(gFrmプリント範囲.txtクラスTo, System.Windows.Forms.TextBox).Text
+                        drwNewRow("FROM") = gFrmプリント範囲.txtクラスFrom.Text
+                        drwNewRow("TO") = gFrmプリント範囲.txtクラスTo.Text
                         drwNewRow("TOFLAG") = .gudt項目Data(intK).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNewRow)
                     End If
@@ -477,8 +477,8 @@ Partial Public Class RptYA0231_Out
                         drwNewRow = dtbTitle.NewRow()
                         drwNewRow("POSY") = .gudt項目Data(intK).mintPosY
                         drwNewRow("NAME") = Replace(.gudt項目Data(intK).mstrName, "*", "")
-                        drwNewRow("FROM") = CType(gFrmプリント範囲.txt委託From, System.Windows.Forms.TextBox).Text
-                        drwNewRow("TO") = CType(gFrmプリント範囲.txt委託To, System.Windows.Forms.TextBox).Text
+                        drwNewRow("FROM") = gFrmプリント範囲.txt委託From.Text
+                        drwNewRow("TO") = gFrmプリント範囲.txt委託To.Text
                         drwNewRow("TOFLAG") = .gudt項目Data(intK).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNewRow)
                     End If
@@ -488,8 +488,8 @@ Partial Public Class RptYA0231_Out
                         drwNewRow = dtbTitle.NewRow()
                         drwNewRow("POSY") = .gudt項目Data(intK).mintPosY
                         drwNewRow("NAME") = Replace(.gudt項目Data(intK).mstrName, "*", "")
-                        drwNewRow("FROM") = CType(gFrmプリント範囲.txtレポートFrom, System.Windows.Forms.TextBox).Text
-                        drwNewRow("TO") = CType(gFrmプリント範囲.txtレポートTo, System.Windows.Forms.TextBox).Text
+                        drwNewRow("FROM") = gFrmプリント範囲.txtレポートFrom.Text
+                        drwNewRow("TO") = gFrmプリント範囲.txtレポートTo.Text
                         drwNewRow("TOFLAG") = .gudt項目Data(intK).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNewRow)
                     End If
@@ -499,8 +499,8 @@ Partial Public Class RptYA0231_Out
                         drwNewRow = dtbTitle.NewRow()
                         drwNewRow("POSY") = .gudt項目Data(intK).mintPosY
                         drwNewRow("NAME") = Replace(.gudt項目Data(intK).mstrName, "*", "")
-                        drwNewRow("FROM") = CType(gFrmプリント範囲.txtレジFrom, System.Windows.Forms.TextBox).Text
-                        drwNewRow("TO") = CType(gFrmプリント範囲.txtレジTo, System.Windows.Forms.TextBox).Text
+                        drwNewRow("FROM") = gFrmプリント範囲.txtレジFrom.Text
+                        drwNewRow("TO") = gFrmプリント範囲.txtレジTo.Text
                         drwNewRow("TOFLAG") = .gudt項目Data(intK).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNewRow)
                     End If
@@ -510,8 +510,8 @@ Partial Public Class RptYA0231_Out
                         drwNewRow = dtbTitle.NewRow()
                         drwNewRow("POSY") = .gudt項目Data(intK).mintPosY
                         drwNewRow("NAME") = Replace(.gudt項目Data(intK).mstrName, "*", "")
-                        drwNewRow("FROM") = CType(gFrmプリント範囲.txt品番From, System.Windows.Forms.TextBox).Text
-                        drwNewRow("TO") = CType(gFrmプリント範囲.txt品番to, System.Windows.Forms.TextBox).Text
+                        drwNewRow("FROM") = gFrmプリント範囲.txt品番From.Text
+                        drwNewRow("TO") = gFrmプリント範囲.txt品番to.Text
                         drwNewRow("TOFLAG") = .gudt項目Data(intK).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNewRow)
                     End If
@@ -521,8 +521,8 @@ Partial Public Class RptYA0231_Out
                         drwNewRow = dtbTitle.NewRow()
                         drwNewRow("POSY") = .gudt項目Data(intK).mintPosY
                         drwNewRow("NAME") = Replace(.gudt項目Data(intK).mstrName, "*", "")
-                        drwNewRow("FROM") = CType(gFrmプリント範囲.txtカラーFrom, System.Windows.Forms.TextBox).Text
-                        drwNewRow("TO") = CType(gFrmプリント範囲.txtカラーTo, System.Windows.Forms.TextBox).Text
+                        drwNewRow("FROM") = gFrmプリント範囲.txtカラーFrom.Text
+                        drwNewRow("TO") = gFrmプリント範囲.txtカラーTo.Text
                         drwNewRow("TOFLAG") = .gudt項目Data(intK).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNewRow)
                     End If
@@ -532,8 +532,8 @@ Partial Public Class RptYA0231_Out
                         drwNewRow = dtbTitle.NewRow()
                         drwNewRow("POSY") = .gudt項目Data(intK).mintPosY
                         drwNewRow("NAME") = Replace(.gudt項目Data(intK).mstrName, "*", "")
-                        drwNewRow("FROM") = CType(gFrmプリント範囲.txtサイズFrom, System.Windows.Forms.TextBox).Text
-                        drwNewRow("TO") = CType(gFrmプリント範囲.txtサイズTo, System.Windows.Forms.TextBox).Text
+                        drwNewRow("FROM") = gFrmプリント範囲.txtサイズFrom.Text
+                        drwNewRow("TO") = gFrmプリント範囲.txtサイズTo.Text
                         drwNewRow("TOFLAG") = .gudt項目Data(intK).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNewRow)
                     End If
@@ -543,8 +543,8 @@ Partial Public Class RptYA0231_Out
                         drwNewRow = dtbTitle.NewRow()
                         drwNewRow("POSY") = .gudt項目Data(intK).mintPosY
                         drwNewRow("NAME") = Replace(.gudt項目Data(intK).mstrName, "*", "")
-                        drwNewRow("FROM") = CType(gFrmプリント範囲.txt季節From, System.Windows.Forms.TextBox).Text
-                        drwNewRow("TO") = CType(gFrmプリント範囲.txt季節To, System.Windows.Forms.TextBox).Text
+                        drwNewRow("FROM") = gFrmプリント範囲.txt季節From.Text
+                        drwNewRow("TO") = gFrmプリント範囲.txt季節To.Text
                         drwNewRow("TOFLAG") = .gudt項目Data(intK).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNewRow)
                     End If
@@ -564,8 +564,8 @@ Partial Public Class RptYA0231_Out
                         drwNewRow = dtbTitle.NewRow()
                         drwNewRow("POSY") = .gudt項目Data(intK).mintPosY
                         drwNewRow("NAME") = Replace(.gudt項目Data(intK).mstrName, "*", "")
-                        drwNewRow("FROM") = CType(gFrmプリント範囲.txt年月日From, System.Windows.Forms.TextBox).Text
-                        drwNewRow("TO") = CType(gFrmプリント範囲.txt年月日To, System.Windows.Forms.TextBox).Text
+                        drwNewRow("FROM") = gFrmプリント範囲.txt年月日From.Text
+                        drwNewRow("TO") = gFrmプリント範囲.txt年月日To.Text
                         drwNewRow("TOFLAG") = .gudt項目Data(intK).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNewRow)
                     End If
@@ -575,8 +575,8 @@ Partial Public Class RptYA0231_Out
                         drwNewRow = dtbTitle.NewRow()
                         drwNewRow("POSY") = .gudt項目Data(intK).mintPosY
                         drwNewRow("NAME") = Replace(.gudt項目Data(intK).mstrName, "*", "")
-                        drwNewRow("FROM") = CType(gFrmプリント範囲.txt年月日２From, System.Windows.Forms.TextBox).Text
-                        drwNewRow("TO") = CType(gFrmプリント範囲.txt年月日２To, System.Windows.Forms.TextBox).Text
+                        drwNewRow("FROM") = gFrmプリント範囲.txt年月日２From.Text
+                        drwNewRow("TO") = gFrmプリント範囲.txt年月日２To.Text
                         drwNewRow("TOFLAG") = .gudt項目Data(intK).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNewRow)
                     End If
@@ -586,8 +586,8 @@ Partial Public Class RptYA0231_Out
                         drwNewRow = dtbTitle.NewRow()
                         drwNewRow("POSY") = .gudt項目Data(intK).mintPosY
                         drwNewRow("NAME") = Replace(.gudt項目Data(intK).mstrName, "*", "")
-                        drwNewRow("FROM") = CType(gFrmプリント範囲.txt年月日３From, System.Windows.Forms.TextBox).Text
-                        drwNewRow("TO") = CType(gFrmプリント範囲.txt年月日３To, System.Windows.Forms.TextBox).Text
+                        drwNewRow("FROM") = gFrmプリント範囲.txt年月日３From.Text
+                        drwNewRow("TO") = gFrmプリント範囲.txt年月日３To.Text
                         drwNewRow("TOFLAG") = .gudt項目Data(intK).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNewRow)
                     End If
@@ -597,8 +597,8 @@ Partial Public Class RptYA0231_Out
                         drwNewRow = dtbTitle.NewRow()
                         drwNewRow("POSY") = .gudt項目Data(intK).mintPosY
                         drwNewRow("NAME") = Replace(.gudt項目Data(intK).mstrName, "*", "")
-                        drwNewRow("FROM") = CType(gFrmプリント範囲.txt年月日４From, System.Windows.Forms.TextBox).Text
-                        drwNewRow("TO") = CType(gFrmプリント範囲.txt年月日４To, System.Windows.Forms.TextBox).Text
+                        drwNewRow("FROM") = gFrmプリント範囲.txt年月日４From.Text
+                        drwNewRow("TO") = gFrmプリント範囲.txt年月日４To.Text
                         drwNewRow("TOFLAG") = .gudt項目Data(intK).mintToTxtFlag
                         dtbTitle.Rows.Add(drwNewRow)
                     End If
