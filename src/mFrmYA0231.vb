@@ -117,8 +117,6 @@ Partial Public Class mFrmYA0231
     Private Sub mFrmYA0231_Load(ByVal sender As Object, _
                              ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Dim strPATH As String
-
         gstrVER = "Ver " & Me.ProductVersion
         gstrAPL_PATH = Application.StartupPath
 
@@ -936,7 +934,6 @@ Partial Public Class mFrmYA0231
     ''' a switch the From/To boxes are used.
     ''' </summary>
     Public Sub gFrmプリント範囲_Rbn1Chg(ByVal e As Integer)
-        Dim intFlag As Integer
         With gFrmプリント範囲
             '項目表示制御
 
@@ -1066,7 +1063,6 @@ Partial Public Class mFrmYA0231
     ''' 22 and 20.
     ''' </summary>
     Private Sub subＣＳＶ書出処理()
-        Dim strFile_Name As String
         Dim intStatus As Integer
 
         With gobjCommDB
@@ -1092,7 +1088,6 @@ Partial Public Class mFrmYA0231
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".CSV"
         gobjCommDB.pfcCSV_Write_Main()
 
-        strFile_Name = gobjCommDB.mstrCSV_Write_File_Name
         intStatus = gobjCommDB.mintCSV_Write_Status
         If intStatus = 0 Then
 
@@ -1376,7 +1371,7 @@ Partial Public Class mFrmYA0231
 
             For I = 0 To intCNT - 1
                 drwDATA_ROW = .gudtOutTable_1.Rows(I)
-                Call subRowData_Syori((intType), drwDATA_ROW)
+                Call subRowData_Syori(intType, drwDATA_ROW)
             Next
 
         End With
@@ -2046,7 +2041,6 @@ Partial Public Class mFrmYA0231
     Private Sub sub店舗_範囲_To_集計()
 
         Dim I As Integer
-        Dim intTotal As Integer
         Dim intCnt As Integer
         Dim intMax As Integer
 
@@ -2073,7 +2067,6 @@ Partial Public Class mFrmYA0231
     Private Sub sub部門_範囲_To_集計()
 
         Dim I As Integer
-        Dim intTotal As Integer
         Dim intCnt As Integer
         Dim intMax As Integer
 
@@ -2100,7 +2093,6 @@ Partial Public Class mFrmYA0231
     Private Sub sub仕入先_範囲_To_集計()
 
         Dim I As Integer
-        Dim intTotal As Integer
         Dim intCnt As Integer
         Dim intMax As Integer
 
@@ -2127,7 +2119,6 @@ Partial Public Class mFrmYA0231
     Private Sub subメーカー_範囲_To_集計()
 
         Dim I As Integer
-        Dim intTotal As Integer
         Dim intCnt As Integer
         Dim intMax As Integer
 
@@ -2152,7 +2143,6 @@ Partial Public Class mFrmYA0231
     Private Sub sub季節_範囲_To_集計()
 
         Dim I As Integer
-        Dim intTotal As Integer
         Dim intCnt As Integer
         Dim intMax As Integer
 
@@ -2179,7 +2169,6 @@ Partial Public Class mFrmYA0231
     ''' gFrmプリント範囲_Out produce the PDF.
     ''' </summary>
     Private Function subPDFFile_Out() As Integer
-        Dim strFile_Name As String
         Dim intStatus As Integer
 
         gobjCommDB.mstrCSV_Write_Title = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "ＰＤＦ書出し"
@@ -2191,7 +2180,6 @@ Partial Public Class mFrmYA0231
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".PDF"
         gobjCommDB.pfcCSV_Write_Main()
 
-        strFile_Name = gobjCommDB.mstrCSV_Write_File_Name
         intStatus = gobjCommDB.mintCSV_Write_Status
         If intStatus = 0 Then
 
