@@ -1703,7 +1703,7 @@ Partial Public Class mFrmYA0231
 
                             ' The PDF is produced through fPrint with gintPrintType 3, and only
                             ' when the file dialog returned 0.
-                            intStatus = subPDFFile_Out()
+                            intStatus = fncPDFFile_Out()
 
                             If intStatus = 0 Then
 
@@ -2168,7 +2168,7 @@ Partial Public Class mFrmYA0231
     ''' gstrIniPDF_PATH, never the last one used. The status is returned, and only 0 lets
     ''' gFrmプリント範囲_Out produce the PDF.
     ''' </summary>
-    Private Function subPDFFile_Out() As Integer
+    Private Function fncPDFFile_Out() As Integer
         Dim intStatus As Integer
 
         gobjCommDB.mstrCSV_Write_Title = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "ＰＤＦ書出し"
