@@ -18,16 +18,15 @@ Public Class mFrmRptPrint
 
     Private Sub mFrmRptPrint_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         mrpt = New RptYA0231_Out
-        Dim rpt As RptYA0231_Out = mrpt
-        rpt.Run()
+        mrpt.Run()
         Select Case gintPrintType
             Case 1
                 Text = gHeaderTitle.TrimEnd & " " & Text
-                mViewer.Document = rpt.Document
+                mViewer.Document = mrpt.Document
             Case 2
-                rpt.Document.Print(If(gstrPrinterNm.Trim = "", gstrIniプリンター, gstrPrinterNm.Trim))
+                mrpt.Document.Print(If(gstrPrinterNm.Trim = "", gstrIniプリンター, gstrPrinterNm.Trim))
             Case 3
-                rpt.Document.ExportPdf(gobjCommDB.mstrCSV_Write_File_Name)
+                mrpt.Document.ExportPdf(gobjCommDB.mstrCSV_Write_File_Name)
         End Select
     End Sub
 
